@@ -26,7 +26,7 @@ Public Class MainForm
         Dim pth As String
         Dim dlen As String
 
-        Dim strArray(6) As String
+        Dim strArray(5) As String
         Dim sopn As String
 
         DWGLV.Items.Clear()
@@ -182,7 +182,7 @@ Public Class MainForm
 
         Dim F0, F1, F2, F3, F4, F5 As String
         Dim i, ilen As Integer
-        Dim strArray(6) As String
+        Dim strArray(5) As String
         Dim lvi As ListViewItem
 
         For i = 0 To nc
