@@ -30,6 +30,12 @@ Public Class MainForm
         Dim sopn As String
 
         DWGLV.Items.Clear()
+        ' A folder that was removed or can't be reached is reported and lists nothing.
+        If Not Directory.Exists(CurFolder.Text) Then
+            DwgProps.DWGPreviewClear()
+            MessageBox.Show("フォルダが見つかりません。" & vbCrLf & CurFolder.Text, "DWGVPROP.EXE")
+            Exit Sub
+        End If
         ' The hidden list box only holds the file paths that the loop reads.
         DWGLB.DataSource = Directory.GetFiles(CurFolder.Text, "*.dwg")
 
@@ -37,9 +43,8 @@ Public Class MainForm
         pth = CurFolder.Text
         For i = 0 To nc - 1
             sfname = DWGLB.Items(i)
-            ' Cuts the folder and one separator off the full path, so it relies on each path
-            ' starting with exactly that folder text.
-            dry = sfname.Substring(pth.Length + 1)
+            ' The file name alone, also where the folder (a drive root) ends with its separator.
+            dry = Path.GetFileName(sfname)
 
             ' Called before the Get reads below so that they refer to this file.
             DwgProps.DWGProps(sfname)
@@ -125,8 +130,8 @@ Public Class MainForm
         CurFolder.Text = My.Settings.CurFolderName
         ' "-" is the default folder setting and label text, meaning no folder has been chosen yet.
         If CurFolder.Text = "-" Then Exit Sub
-        ' ファイル一覧取得
-        DWGLB.DataSource = Directory.GetFiles(CurFolder.Text, "*.dwg")
+        ' ファイル一覧取得 (a saved folder that is gone is reported by RefreshListView)
+        If Directory.Exists(CurFolder.Text) Then DWGLB.DataSource = Directory.GetFiles(CurFolder.Text, "*.dwg")
         RefreshListView()
     End Sub
     '=====================================================================

@@ -81,6 +81,11 @@ Public Class MainFormTests
         Assert.Equal(2, form.DWGLV.Items.Count)
         Assert.Equal({"a.dwg", "図面" & vbNullChar, "鈴木" & vbNullChar}.Concat(Dates("a.dwg")).Append("AC1032"), Row(0))
         Assert.Equal({"b.dwg", "Tanaka" & vbNullChar, "Sato" & vbNullChar}.Concat(Dates("b.dwg")).Append("AC1018"), Row(1))
+
+        ' A drive root as chosen ends with its separator.
+        form.CurFolder.Text = folder & Path.DirectorySeparatorChar
+        Run("RefreshListView")
+        Assert.Equal("a.dwg", Row(0)(0))
     End Sub
 
     <Fact>
@@ -111,6 +116,14 @@ Public Class MainFormTests
         TestDrawing.Write(Path.Combine(folder, "c.dwg"), "AC1018", "", "", ImageFormat.Bmp)
         Run("RegenFolder_Click", form.RegenFolder, EventArgs.Empty)
         Assert.Equal("c.dwg", Row(2)(0))
+
+        ' A folder that is gone is reported and lists nothing.
+        Directory.Move(folder, folder & "~")
+        Answer(DialogResult.OK)
+        Run("RegenFolder_Click", form.RegenFolder, EventArgs.Empty)
+        Directory.Move(folder & "~", folder)
+        Assert.Equal("DWGVPROP.EXE", answered.Single().Text)
+        Assert.Empty(form.DWGLV.Items)
     End Sub
 
     <Fact>
