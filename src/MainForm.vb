@@ -23,7 +23,6 @@ Public Class MainForm
         Dim i, nc As Integer
         Dim dry As String
         Dim wdt As String
-        Dim pth As String
         Dim dlen As String
 
         Dim strArray(5) As String
@@ -40,7 +39,6 @@ Public Class MainForm
         DWGLB.DataSource = Directory.GetFiles(CurFolder.Text, "*.dwg")
 
         nc = DWGLB.Items.Count
-        pth = CurFolder.Text
         For i = 0 To nc - 1
             sfname = DWGLB.Items(i)
             ' The file name alone, also where the folder (a drive root) ends with its separator.
