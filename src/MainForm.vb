@@ -21,9 +21,9 @@ Public Class MainForm
         Dim sauthor As String
         Dim sdver As String
         Dim i, nc As Integer
-        Dim dry As String
+        Dim sname As String
         Dim wdt As String
-        Dim dlen As String
+        Dim cdt As String
 
         Dim strArray(5) As String
         Dim sopn As String
@@ -42,13 +42,13 @@ Public Class MainForm
         For i = 0 To nc - 1
             sfname = DWGLB.Items(i)
             ' The file name alone, also where the folder (a drive root) ends with its separator.
-            dry = Path.GetFileName(sfname)
+            sname = Path.GetFileName(sfname)
 
             ' Called before the Get reads below so that they refer to this file.
             DwgProps.DWGProps(sfname)
 
             wdt = File.GetLastWriteTime(sfname)
-            dlen = File.GetCreationTime(sfname)
+            cdt = File.GetCreationTime(sfname)
             sftitle = DwgProps.GetDWGTITLE
             sauthor = DwgProps.GetDWGAUTHOR
             sopn = DwgProps.GetDWGOPEN
@@ -59,11 +59,11 @@ Public Class MainForm
                 sftitle = sopn
             End If
 
-            strArray(0) = dry
+            strArray(0) = sname
             strArray(1) = sftitle
             strArray(2) = sauthor
             strArray(3) = wdt
-            strArray(4) = dlen
+            strArray(4) = cdt
             strArray(5) = sdver
             DWGLV.Items.Add(New System.Windows.Forms.ListViewItem(strArray))
         Next i
