@@ -79,7 +79,7 @@ Public Class MainForm
         ' Sorting orders rows by the file name text, so the row order differs from GetFiles order.
         DWGLV.Sorting = SortOrder.Ascending
         DWGLV.View = View.Details
-        Dim ch1 As Object = New ColumnHeader, ch2 As Object = New ColumnHeader, ch3 As Object = New ColumnHeader, ch4 As Object = New ColumnHeader, ch5 As Object = New ColumnHeader, ch6 As Object = New ColumnHeader
+        Dim ch1 As New ColumnHeader, ch2 As New ColumnHeader, ch3 As New ColumnHeader, ch4 As New ColumnHeader, ch5 As New ColumnHeader, ch6 As New ColumnHeader
         ch1.Text = "ファイル名"
         ch1.Width = 100
         ch2.Text = "タイトル"
