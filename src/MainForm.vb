@@ -140,17 +140,15 @@ Public Class MainForm
         Dim fn As String
         Dim drdplist() As String
         Dim dataObj As DataObject
-        Dim objEffect As DragDropEffects
 
         If DWGLV.SelectedItems.Count = 0 Then Exit Sub
-        Dim lvi As New ListViewItem
-        lvi = DWGLV.SelectedItems(0)
+        Dim lvi As ListViewItem = DWGLV.SelectedItems(0)
 
         ' Rebuilds the full path from the folder and the file name column.
-        fn = (CurFolder.Text + "\" + lvi.Text)
-        drdplist = (New String() {fn})
+        fn = CurFolder.Text + "\" + lvi.Text
+        drdplist = New String() {fn}
         dataObj = New DataObject(DataFormats.FileDrop, drdplist)
-        objEffect = DWGLV.DoDragDrop(dataObj, DragDropEffects.All)
+        DWGLV.DoDragDrop(dataObj, DragDropEffects.All)
 
     End Sub
     '=====================================================================
@@ -158,8 +156,7 @@ Public Class MainForm
     '=====================================================================
     Private Sub DWGLV_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DWGLV.SelectedIndexChanged
         If DWGLV.SelectedItems.Count = 0 Then Exit Sub
-        Dim lvi As New ListViewItem
-        lvi = DWGLV.SelectedItems(0)
+        Dim lvi As ListViewItem = DWGLV.SelectedItems(0)
 
         ' Clears the old preview before the newly selected file is drawn.
         DwgProps.DWGPreviewClear()
