@@ -180,42 +180,38 @@ Public Class MainForm
         Dim dres(nc) As String
         Dim res As String = ""
 
-        Dim F0, F1, F2, F3, F4, F5 As String
+        Dim sftitle, sauthor As String
         Dim i, ilen As Integer
         Dim strArray(5) As String
         Dim lvi As ListViewItem
 
         For i = 0 To nc
             lvi = DWGLV.Items(i)
-            F0 = lvi.SubItems(0).Text
-            F1 = lvi.SubItems(1).Text
-            F2 = lvi.SubItems(2).Text
-            F3 = lvi.SubItems(3).Text
-            F4 = lvi.SubItems(4).Text
-            F5 = lvi.SubItems(5).Text
+            sftitle = lvi.SubItems(1).Text
+            sauthor = lvi.SubItems(2).Text
 
-            strArray(0) = F0
+            strArray(0) = lvi.SubItems(0).Text
 
-            ilen = F1.Length
+            ilen = sftitle.Length
             If ilen > 0 Then
                 ' Drops the last character of the title; a 4-character title keeps 3, and an empty
                 ' one stays empty.
-                strArray(1) = F1.Substring(0, ilen - 1)
+                strArray(1) = sftitle.Substring(0, ilen - 1)
             Else
                 strArray(1) = ""
             End If
 
-            ilen = F2.Length
+            ilen = sauthor.Length
             If ilen > 0 Then
                 ' The author field is cut the same way as the title.
-                strArray(2) = F2.Substring(0, ilen - 1)
+                strArray(2) = sauthor.Substring(0, ilen - 1)
             Else
                 strArray(2) = ""
             End If
 
-            strArray(3) = F3
-            strArray(4) = F4
-            strArray(5) = F5
+            strArray(3) = lvi.SubItems(3).Text
+            strArray(4) = lvi.SubItems(4).Text
+            strArray(5) = lvi.SubItems(5).Text
 
             dres(i) = String.Join(vbTab, strArray)
         Next
