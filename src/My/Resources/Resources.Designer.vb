@@ -31,8 +31,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  すべてについて、現在のスレッドの CurrentUICulture プロパティをオーバーライドします
-        '''  現在のスレッドの CurrentUICulture プロパティをオーバーライドします。
+        '''  すべてのリソース検索について、現在のスレッドの CurrentUICulture プロパティをオーバーライドします。
         '''</summary>
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
         Friend Property Culture() As Global.System.Globalization.CultureInfo
