@@ -128,8 +128,7 @@ Public Class MainForm
         CurFolder.Text = My.Settings.CurFolderName
         ' "-" is the default folder setting and label text, meaning no folder has been chosen yet.
         If CurFolder.Text = "-" Then Exit Sub
-        ' ファイル一覧取得 (a saved folder that is gone is reported by RefreshListView)
-        If Directory.Exists(CurFolder.Text) Then DWGLB.DataSource = Directory.GetFiles(CurFolder.Text, "*.dwg")
+        ' ファイル一覧取得
         RefreshListView()
     End Sub
     '=====================================================================
